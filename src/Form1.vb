@@ -466,6 +466,9 @@ Public Class Form1
 
                 strLine &= item.YomiLastName & ","
 
+                ' Picture is not written, and its column stays empty.
+                strLine &= ","
+
                 ' The id and hash are written for reference only. Restore reads nothing past
                 ' column 59.
                 strLine &= item.ItemId.ToString() & ","
