@@ -13,6 +13,8 @@ Public Class FormTests
 
     Private Const Header As String = "会社名,部署,氏名,フリガナ,電話1,電話2,電話3,電話4,電話5,電話6,メール1,メール2,メール3"
 
+    Private Const ExportHeader As String = "会社名,,漢字姓名,フリガナ姓名,電話,電話,携帯,PHS,FAX,,メールアドレス,メールアドレス,メールアドレス,,,,"
+
     ' Shows a new Form1 on an STA thread, as the program's start does, and runs the steps on it.
     Private Shared Sub WithForm(ByVal steps As Action(Of Form))
         Dim failure As Exception = Nothing
@@ -108,9 +110,12 @@ Public Class FormTests
         WithForm(
             Sub(form)
                 Click(form, "btnImport", Csv(TwoRows))
-                Assert.Equal({
+                Dim exported() As String = Save(form, "btnExport")
+                Assert.Equal({ExportHeader,
                     ",,山田 太郎,ヤマダ タロウ,03-1111-2222,,携帯: 090-1111-2222,PHS: 070-1111-2222,FAX: 03-1111-3333,,taro@example.jp,,,,,,",
-                    ",,佐藤 ,サトウ ,,,携帯: ,PHS: ,FAX: ,,,,,,,,"}, Save(form, "btnExport"))
+                    ",,佐藤 ,サトウ ,,,携帯: ,PHS: ,FAX: ,,,,,,,,"}, exported)
+                Click(form, "btnImport", Csv(exported))
+                Assert.Equal(exported, Save(form, "btnExport"))
             End Sub)
     End Sub
 
@@ -123,7 +128,7 @@ Public Class FormTests
         WithForm(
             Sub(form)
                 Click(form, "btnRestore", input)
-                Assert.Equal({
+                Assert.Equal({ExportHeader,
                     ",,山田 花子,ヤマダ ハナコ,03-1,03-2,携帯: 090-1,PHS: 070-1,FAX: 03-9,,a@example.jp,b@example.jp,c@example.jp,,,,",
                     ",,佐藤 , ,,,携帯: ,PHS: ,FAX: ,,,,,,,,"}, Save(form, "btnExport"))
             End Sub)
@@ -152,19 +157,19 @@ Public Class FormTests
         Dim birthday As New Date(2001, 2, 3)
         Dim day As String = birthday.ToShortDateString()
         Dim rows() As String = {
-            BackupRow((0, "account"), (1, day), (4, day), (5, "一行目<br>二行目"), (11, "本町<br>1-2"), (15, """仕事 家族"""),
+            BackupRow((0, "account"), (1, day), (4, day), (5, """一行目,<br>二行目"""), (11, "本町<br>1-2"), (15, """仕事,家族"""),
                       (24, """山田  太郎"""), (25, "太郎"), (39, "山田"), (56, "http://example.jp/")),
             BackupRow((15, """"""), (24, """佐藤"""), (39, "佐藤"))}
         WithForm(
             Sub(form)
                 Click(form, "btnRestore", Csv("header", rows(0), rows(1)))
                 Dim first As Contact = Saved(form)(0)
-                Assert.Equal({"一行目" & vbCrLf & "二行目", "仕事,家族"}, {first.Body, first.Categories})
+                Assert.Equal({"一行目," & vbCrLf & "二行目", "仕事,家族", "太郎"}, {first.Body, first.Categories, first.FirstName})
                 Assert.Equal(birthday, first.Birthday)
                 Dim lines() As String = Save(form, "btnBackup")
                 Assert.Equal(3, lines.Length)
                 For i As Integer = 0 To 1
-                    Assert.Equal(rows(i).Split(","c).Take(61), lines(i + 1).Split(","c).Take(61))
+                    Assert.StartsWith(rows(i).Substring(0, rows(i).Length - 2), lines(i + 1))
                 Next
             End Sub)
     End Sub
@@ -220,8 +225,8 @@ Public Class FormTests
                 Dim input As String = Csv(Header, TwoRows(1), ",,鈴木,,", TwoRows(2))
                 Assert.Throws(Of IndexOutOfRangeException)(Sub() Click(form, "btnImport", input))
                 Dim lines() As String = Save(form, "btnExport")
-                Assert.Single(lines)
-                Assert.StartsWith(",,山田 太郎,", lines(0))
+                Assert.Equal(2, lines.Length)
+                Assert.StartsWith(",,山田 太郎,", lines(1))
             End Sub)
     End Sub
 End Class
