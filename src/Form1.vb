@@ -548,8 +548,6 @@ Public Class Form1
                         ' Each row needs at least 60 columns, indexes 0–59, or the indexing below
                         ' throws.
                         line = reader.ReadLine()
-                        Dim delimStr As String = ","
-                        Dim delimiter() As Char = delimStr.ToCharArray()
 
                         Dim data() As String
                         ' A field wrapped in double quotes, with any quote inside doubled, is one
