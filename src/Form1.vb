@@ -86,13 +86,11 @@ Public Class Form1
                         'ラインを読む
                         Dim line As String
                         line = reader.ReadLine()
-                        Dim delimStr As String = ","
-                        Dim delimiter() As Char = delimStr.ToCharArray()
 
                         Dim data() As String
                         ' Each row needs at least 13 columns. A shorter row, including a blank line,
                         ' throws IndexOutOfRangeException here and stops the import.
-                        data = line.Split(delimiter)
+                        data = line.Split(","c)
 
                         Dim c As Contact = contacts.Items.AddNew()
 
