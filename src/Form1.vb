@@ -104,7 +104,7 @@ Public Class Form1
                             c.LastName = "新規"
                         Else
                             bufstr = data(2).Replace("""", "")
-                            buf = bufstr.Split(CChar(" "))
+                            buf = bufstr.Split(" "c)
                             c.LastName = buf(0)
                             If (buf.Length = 2) Then
                                 c.FirstName = buf(1)
@@ -117,7 +117,7 @@ Public Class Form1
                             c.YomiLastName = ""
                         Else
                             bufstr = data(3).Replace("""", "")
-                            buf = bufstr.Split(CChar(" "))
+                            buf = bufstr.Split(" "c)
                             c.YomiLastName = buf(0)
                             If (buf.Length = 2) Then
                                 c.YomiFirstName = buf(1)
@@ -129,7 +129,7 @@ Public Class Form1
 
                             Dim phones() As String
                             bufstr = data(j).Replace("""", "")
-                            phones = bufstr.Split(CChar(" "))
+                            phones = bufstr.Split(" "c)
 
                             ' Columns 4–9 are tried in order. An unlabelled value fills Home, then
                             ' Home2, then is appended to Body. An empty column splits to {""} and
